@@ -198,7 +198,7 @@ Public Class ConSettings
     Private Sub ConSettings_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' OpenForms still counts this form while it closes. A count of 1 or less means no other
         ' form is open, so the whole application exits.
-        If Application.OpenForms.Count <= 1 Then Application.Exit()
+        If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
 #End Region

@@ -7,7 +7,7 @@ Module Mod_Reg
     ''' </summary>
     Public Function InternetCheck() As Boolean
 
-        Dim myUri As New Uri("http://www.google.com/")
+        Dim myUri As New Uri(My.Settings.InternetCheckUrl)
         Dim myWebRequest As WebRequest = Nothing
         Dim myWebResponse As WebResponse = Nothing
         Try
@@ -30,7 +30,7 @@ Module Mod_Reg
     ''' </summary>
     Public Function ServiceCheck() As Boolean
 
-        Dim myUri As New Uri("http://www.vendor.example/")
+        Dim myUri As New Uri(My.Settings.ServiceCheckUrl)
         Dim myWebRequest As WebRequest = Nothing
         Dim myWebResponse As WebResponse = Nothing
         Try

@@ -18,7 +18,7 @@ Public Class Reg_ActPanel
         Finally
             ' The closing form still counts in OpenForms here, so the application exits only when
             ' no other form is open.
-            If Application.OpenForms.Count <= 1 Then
+            If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then
                 Application.Exit()
             End If
         End Try

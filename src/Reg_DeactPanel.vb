@@ -7,7 +7,7 @@ Public Class Reg_DeactPanel
     Private Sub Reg_DeactPanel_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' OpenForms still includes this form while it closes, so a count of one or less means it
         ' is the last form and the application exits.
-        If Application.OpenForms.Count <= 1 Then Application.Exit()
+        If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
 #End Region

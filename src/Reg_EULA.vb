@@ -14,7 +14,7 @@ Public Class Reg_EULA
         Finally
             ' Exits only when this is the last open form; a form shown before closing keeps the
             ' application running.
-            If Application.OpenForms.Count <= 1 Then Application.Exit()
+            If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
         End Try
     End Sub
 

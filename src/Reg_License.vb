@@ -19,7 +19,7 @@ Public Class Reg_License
             ' The closing form still counts in OpenForms, so the app exits only when no other
             ' screen was opened first. Every path that closes this form must Show its next screen
             ' before calling Close.
-            If Windows.Forms.Application.OpenForms.Count <= 1 Then
+            If Windows.Forms.Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then
                 Windows.Forms.Application.Exit()
             End If
         End Try

@@ -9,7 +9,7 @@ Public Class Reg_Validate
         Catch ex As Exception
 
         Finally
-            If Application.OpenForms.Count <= 1 Then
+            If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then
                 'everything is now closed
                 Application.Exit()
 

@@ -19,7 +19,7 @@ Public Class UsersGuide
         ' The closing form is still counted in OpenForms while FormClosing runs. A count of 1
         ' therefore means this is the last open window, and Application.Exit then ends the
         ' application.
-        If Application.OpenForms.Count <= 1 Then
+        If Application.OpenForms.Count <= 1 AndAlso e.CloseReason <> CloseReason.ApplicationExitCall Then
             'If no remaining open forms, close the application
             Application.Exit()
         End If
