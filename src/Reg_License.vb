@@ -103,8 +103,10 @@ Public Class Reg_License
                 ' stays hidden until then, so only the screen opened above appears.
                 Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf Me.Close))
             Else
-                Me.Visible = True
+                ' Restored before it is shown: under Mono a window mapped while minimized never
+                ' reports itself shown, and Show waits for it forever.
                 Me.WindowState = FormWindowState.Normal
+                Me.Visible = True
             End If
         End Try
 

@@ -9,10 +9,11 @@ Namespace System.Data.SqlServerCe
     Public Class SqlCeConnection
         Implements IDisposable
 
-        Friend ReadOnly Inner As SqliteConnection
+        Friend ReadOnly Inner As New SqliteConnection()
+        Private ReadOnly connectionString As String
 
         Public Sub New(ByVal connectionString As String)
-            Inner = New SqliteConnection("Data Source=" & DataSourcePath(connectionString))
+            Me.connectionString = connectionString
         End Sub
 
         ' DataSource from the connection string, with |DataDirectory| resolved as ADO.NET does:
@@ -31,7 +32,9 @@ Namespace System.Data.SqlServerCe
             Throw New ArgumentException("The connection string names no DataSource.")
         End Function
 
+        ' |DataDirectory| is resolved when the connection opens.
         Public Sub Open()
+            Inner.ConnectionString = "Data Source=" & DataSourcePath(connectionString)
             Inner.Open()
         End Sub
 
