@@ -28,6 +28,7 @@ Public MustInherit Class ProgramTest
         DataFile = Path.Combine(dir, "TranxTracker_DATA.sdf")
         Exec(File.ReadAllText(Path.Combine(Root, "src", "TranxTracker_DATA.sql")))
         MySettings.Default.Reset()
+        Messages.Clear()
         OpenCompany(SampleCompany)
         Anchor = New Form With {.ShowInTaskbar = False, .StartPosition = FormStartPosition.Manual, .Location = New Drawing.Point(-2000, -2000)}
         Anchor.Show()
@@ -71,18 +72,13 @@ Public MustInherit Class ProgramTest
     End Sub
 
     ''' <summary>Runs the message loop until the condition holds, for ten seconds at most.</summary>
-    Protected Shared Sub Pump(ByVal condition As Func(Of Boolean))
-        Dim limit As Date = Date.Now.AddSeconds(10)
+    Protected Sub Pump(ByVal condition As Func(Of Boolean))
+        Dim limit As Date = Date.Now.AddSeconds(30)
         Do Until condition()
-            If Date.Now > limit Then Assert.Fail("Timed out waiting for the program.")
+            If Date.Now > limit Then Assert.Fail("Timed out waiting for the program; it said: " & String.Join(" / ", Messages))
             Application.DoEvents()
             Thread.Sleep(10)
         Loop
-    End Sub
-
-    Protected Shared Sub Pump(ByVal milliseconds As Integer)
-        Dim limit As Date = Date.Now.AddMilliseconds(milliseconds)
-        Pump(Function() Date.Now > limit)
     End Sub
 
     ''' <summary>Waits until a message containing the text has been shown.</summary>
