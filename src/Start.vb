@@ -130,10 +130,9 @@ Public Class Start
     End Sub
 
     ''' <summary>
-    ''' After a deactivation: the report functions stay disabled until the install is reactivated.
+    ''' After a deactivation this installation is disabled until reactivated: so are its report functions.
     ''' </summary>
     Public Sub LockStart()
-        MessageBox.Show("TranxTracker has been deactivated on this machine; this installation will be disabled until reactivated.", "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
         SetReportFunctions(False)
     End Sub
 
