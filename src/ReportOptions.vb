@@ -26,6 +26,8 @@ Public Class ReportOptions
     Private Shared ReadOnly FilterTables() As String = {"MyAccounts", "MyClasses", "MyEntities", "MyItems"}
     Private Shared ReadOnly FilterColumns() As String = {"AccountName", "ClassName", "EntityName", "ItemName"}
     Private Shared ReadOnly FilterAll() As String = {"All Accounts", "All Classes", "All Entities", "All Items"}
+    ' A series' MyReports column suffixes, in the order PrepSeriesData reads them.
+    Private Shared ReadOnly SeriesFields() As String = {"Name", "Type", "Year", "Enabled"}.Concat(FilterFields).ToArray()
 
     Friend ReadOnly SeriesName(4) As TextBox
     Friend ReadOnly SeriesType(4) As ComboBox
@@ -182,10 +184,8 @@ Public Class ReportOptions
         For n As Integer = 0 To 4
             Dim values As New List(Of String) From {SeriesName(n).Text, SeriesType(n).Text, SeriesYear(n).Text, SeriesEnabled(n).Checked.ToString}
             values.AddRange(SeriesFilters(n).Select(Function(list) list.Text))
-            Dim fields As New List(Of String) From {"Name", "Type", "Year", "Enabled"}
-            fields.AddRange(FilterFields)
-            For i As Integer = 0 To fields.Count - 1
-                Dim column As String = "S" & (n + 1).ToString & fields(i)
+            For i As Integer = 0 To SeriesFields.Length - 1
+                Dim column As String = "S" & (n + 1).ToString & SeriesFields(i)
                 columns.Add(column)
                 cmd.Parameters.AddWithValue("@" & column, values(i))
             Next

@@ -38,7 +38,8 @@ Module LicenseServer
         Dim body As String = "OK"
         context.Response.ContentType = "text/plain"
         If context.Request.HttpMethod = "POST" AndAlso action IsNot Nothing Then
-            Dim operation As String = action.Trim(""""c).Substring(action.Trim(""""c).LastIndexOf("/"c) + 1)
+            Dim operation As String = action.Trim(""""c)
+            operation = operation.Substring(operation.LastIndexOf("/"c) + 1)
             If Not Refusals.ContainsKey(operation) Then
                 context.Response.StatusCode = 500
                 body = "Unknown operation"

@@ -108,7 +108,8 @@ Public MustInherit Class ProgramTest
         Return CType(form.Controls.Find(name, True)(0), T)
     End Function
 
-    Protected Function Exec(ByVal sql As String, ParamArray values() As Object) As Integer
+    ''' <summary>Runs SQL on the data file with its values as @p0, @p1, ….</summary>
+    Private Function Run(Of T)(ByVal sql As String, ByVal values() As Object, ByVal execute As Func(Of SqlCeCommand, T)) As T
         Using conn As New SqlCeConnection("DataSource = " & DataFile), cmd As New SqlCeCommand
             conn.Open()
             cmd.Connection = conn
@@ -116,29 +117,26 @@ Public MustInherit Class ProgramTest
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i.ToString, values(i))
             Next
-            Return cmd.ExecuteNonQuery()
+            Return execute(cmd)
         End Using
+    End Function
+
+    Protected Function Exec(ByVal sql As String, ParamArray values() As Object) As Integer
+        Return Run(sql, values, Function(cmd) cmd.ExecuteNonQuery())
     End Function
 
     Protected Function Scalar(ByVal sql As String) As Object
-        Using conn As New SqlCeConnection("DataSource = " & DataFile), cmd As New SqlCeCommand
-            conn.Open()
-            cmd.Connection = conn
-            cmd.CommandText = sql
-            Return cmd.ExecuteScalar()
-        End Using
+        Return Run(sql, {}, Function(cmd) cmd.ExecuteScalar())
     End Function
 
     Protected Function StartupRow() As String
-        Using conn As New SqlCeConnection("DataSource = " & DataFile), cmd As New SqlCeCommand
-            conn.Open()
-            cmd.Connection = conn
-            cmd.CommandText = "SELECT * From Startup"
-            Dim dr As SqlCeDataReader = cmd.ExecuteReader()
-            dr.Read()
-            Dim row As String = String.Join("|", Enumerable.Range(0, 7).Select(Function(i) dr.Item(i).ToString))
-            dr.Dispose()
-            Return row
-        End Using
+        Return Run("SELECT * From Startup", {},
+                   Function(cmd)
+                       Dim dr As SqlCeDataReader = cmd.ExecuteReader()
+                       dr.Read()
+                       Dim row As String = String.Join("|", Enumerable.Range(0, 7).Select(Function(i) dr.Item(i).ToString))
+                       dr.Dispose()
+                       Return row
+                   End Function)
     End Function
 End Class
