@@ -207,9 +207,10 @@ Public Class ConSettings
 
         Try
             BTN_Save.Text = "Save Settings"
-            ' "Unspecified" marks a name that was never saved. The default name adds the current
+            ' "Unspecified" marks a name that was never saved; so does "", which Mono stores for a
+            ' name never set when another setting is saved. The default name adds the current
             ' date in the local short format.
-            If My.Settings.QBAppName = "Unspecified" Then
+            If My.Settings.QBAppName = "Unspecified" OrElse My.Settings.QBAppName = "" Then
                 TB_ConnName.Text = "TranxTracker " + Date.Now.ToShortDateString
             Else
                 TB_ConnName.Text = My.Settings.QBAppName
