@@ -26,6 +26,8 @@ Partial Class ReportOptions
         Me.TB_Title = New System.Windows.Forms.TextBox()
         Me.TAB_Series = New System.Windows.Forms.TabControl()
         Me.BTN_Save = New System.Windows.Forms.Button()
+        Me.BTN_Sync = New System.Windows.Forms.Button()
+        Me.BTN_Discard = New System.Windows.Forms.Button()
         Me.PBAR1 = New System.Windows.Forms.ProgressBar()
         Me.LBL_Status = New System.Windows.Forms.Label()
         Me.SuspendLayout()
@@ -62,16 +64,34 @@ Partial Class ReportOptions
         Me.BTN_Save.Text = "Save"
         Me.BTN_Save.UseVisualStyleBackColor = True
         '
+        'BTN_Sync
+        '
+        Me.BTN_Sync.Location = New System.Drawing.Point(12, 322)
+        Me.BTN_Sync.Name = "BTN_Sync"
+        Me.BTN_Sync.Size = New System.Drawing.Size(109, 23)
+        Me.BTN_Sync.TabIndex = 3
+        Me.BTN_Sync.Text = "Sync Filters"
+        Me.BTN_Sync.UseVisualStyleBackColor = True
+        '
+        'BTN_Discard
+        '
+        Me.BTN_Discard.Location = New System.Drawing.Point(188, 322)
+        Me.BTN_Discard.Name = "BTN_Discard"
+        Me.BTN_Discard.Size = New System.Drawing.Size(109, 23)
+        Me.BTN_Discard.TabIndex = 4
+        Me.BTN_Discard.Text = "Discard Report"
+        Me.BTN_Discard.UseVisualStyleBackColor = True
+        '
         'PBAR1
         '
-        Me.PBAR1.Location = New System.Drawing.Point(12, 322)
+        Me.PBAR1.Location = New System.Drawing.Point(12, 355)
         Me.PBAR1.Name = "PBAR1"
-        Me.PBAR1.Size = New System.Drawing.Size(280, 10)
+        Me.PBAR1.Size = New System.Drawing.Size(400, 10)
         '
         'LBL_Status
         '
         Me.LBL_Status.AutoSize = True
-        Me.LBL_Status.Location = New System.Drawing.Point(12, 336)
+        Me.LBL_Status.Location = New System.Drawing.Point(12, 369)
         Me.LBL_Status.Name = "LBL_Status"
         Me.LBL_Status.Size = New System.Drawing.Size(73, 13)
         Me.LBL_Status.Text = "Status: Ready"
@@ -81,10 +101,12 @@ Partial Class ReportOptions
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.ControlLightLight
-        Me.ClientSize = New System.Drawing.Size(424, 358)
+        Me.ClientSize = New System.Drawing.Size(424, 391)
         Me.Controls.Add(Me.LBL_Status)
         Me.Controls.Add(Me.PBAR1)
         Me.Controls.Add(Me.BTN_Save)
+        Me.Controls.Add(Me.BTN_Sync)
+        Me.Controls.Add(Me.BTN_Discard)
         Me.Controls.Add(Me.TAB_Series)
         Me.Controls.Add(Me.TB_Title)
         Me.Controls.Add(Me.Label1)
@@ -100,6 +122,8 @@ Partial Class ReportOptions
     Friend WithEvents TB_Title As System.Windows.Forms.TextBox
     Friend WithEvents TAB_Series As System.Windows.Forms.TabControl
     Friend WithEvents BTN_Save As System.Windows.Forms.Button
+    Friend WithEvents BTN_Sync As System.Windows.Forms.Button
+    Friend WithEvents BTN_Discard As System.Windows.Forms.Button
     Friend WithEvents PBAR1 As System.Windows.Forms.ProgressBar
     Friend WithEvents LBL_Status As System.Windows.Forms.Label
 End Class

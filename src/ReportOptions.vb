@@ -2,9 +2,9 @@ Imports System.Data.SqlServerCe
 
 ''' <summary>
 ''' Builds or edits a report: its title and five series, each with a name, transaction type, year,
-''' Enabled, and account, class, entity and item filters. Opening it syncs the filter lists from
+''' Enabled, and account, class, entity and item filters. Sync Filters syncs the filter lists from
 ''' QuickBooks through Mod_Filters; Save writes the report into MyReports in the column order that
-''' Mod_SeriesBuilder.PrepSeriesData reads.
+''' Mod_SeriesBuilder.PrepSeriesData reads, and Discard Report deletes the report opened with Edit.
 ''' </summary>
 Public Class ReportOptions
 
@@ -98,6 +98,11 @@ Public Class ReportOptions
         TB_Title.Text = EditTitle
         FillFilters()
         If EditTitle <> "" Then LoadReport(EditTitle)
+        BTN_Discard.Visible = (EditTitle <> "")
+    End Sub
+
+    Private Sub BTN_Sync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Sync.Click
+        BTN_Sync.Enabled = False
         isSyncUnderway = True
         Mod_Filters.InitializeBW()
     End Sub
@@ -150,6 +155,7 @@ Public Class ReportOptions
 
     Private Sub ShowIdle()
         isSyncUnderway = False
+        BTN_Sync.Enabled = True
         PBAR1.Value = 0
         LBL_Status.Text = "Status: Ready"
     End Sub
@@ -196,6 +202,18 @@ Public Class ReportOptions
 
         Start.LoadReports()
         Start.DDL_Report.SelectedItem = title
+        Me.Close()
+    End Sub
+
+    Private Sub BTN_Discard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Discard.Click
+        Dim cmd As New SqlCeCommand
+        cmd.Connection = Start._conn
+        cmd.CommandText = "DELETE From MyReports Where ReportTitle = @ReportTitle"
+        cmd.Parameters.AddWithValue("@ReportTitle", EditTitle)
+        cmd.ExecuteNonQuery()
+        cmd.Dispose()
+
+        Start.LoadReports()
         Me.Close()
     End Sub
 End Class

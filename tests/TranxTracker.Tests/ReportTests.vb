@@ -13,8 +13,8 @@ Public Class ReportTests
         SaveConnection()
     End Sub
 
-    ''' <summary>Opens ReportOptions as Start does and waits for its filter sync to list the accounts.</summary>
-    Private Function OpenReportOptions(ByVal title As String) As ReportOptions
+    ''' <summary>Opens ReportOptions as Start does, with no accounts synced yet.</summary>
+    Private Function ShowReportOptions(ByVal title As String) As ReportOptions
         Exec("DELETE From MyAccounts")
         Dim start As Start = MyProject.Forms.Start
         start.Show()
@@ -24,7 +24,13 @@ Public Class ReportTests
             start.DDL_Report.SelectedItem = title
             Click(start.BTN_Edit)
         End If
-        Dim options As ReportOptions = MyProject.Forms.ReportOptions
+        Return MyProject.Forms.ReportOptions
+    End Function
+
+    ''' <summary>Opens ReportOptions, clicks Sync Filters and waits for the accounts.</summary>
+    Private Function OpenReportOptions(ByVal title As String) As ReportOptions
+        Dim options As ReportOptions = ShowReportOptions(title)
+        Click(options.BTN_Sync)
         Pump(Function() options.SeriesFilters(0)(0).Items.Contains("Checking"))
         Return options
     End Function
@@ -64,8 +70,12 @@ Public Class ReportTests
         New String() {"Checks", "Check", "2023", "All Accounts", "All Entities"}}
 
     <Test>
-    Public Sub OpeningReportOptionsSyncsTheFiltersFromTheCompanyFile()
-        Dim options As ReportOptions = OpenReportOptions("")
+    Public Sub SyncFiltersFillsTheListsFromTheCompanyFile()
+        Dim options As ReportOptions = ShowReportOptions("")
+        CollectionAssert.AreEqual({"All Accounts"}, options.SeriesFilters(0)(0).Items)
+        Assert.IsFalse(options.BTN_Discard.Visible)
+        Click(options.BTN_Sync)
+        Pump(Function() options.BTN_Sync.Enabled)
         Assert.AreEqual(5L, Scalar("SELECT COUNT(*) From MyAccounts"))
         Assert.AreEqual(0L, Scalar("SELECT COUNT(*) From MyAccounts Where AccountName = 'Old Savings'"))
         Assert.AreEqual(2L, Scalar("SELECT COUNT(*) From MyClasses"))
@@ -81,6 +91,7 @@ Public Class ReportTests
         OpenCompany(Nothing)
         MyProject.Forms.Start.Show()
         MyProject.Forms.ReportOptions.Show()
+        Click(MyProject.Forms.ReportOptions.BTN_Sync)
         ExpectMessage("failed to establish a connection with Quickbooks")
         Assert.AreEqual(1L, Scalar("SELECT COUNT(*) From MyAccounts"))
         CollectionAssert.AreEqual({"All Accounts", "Kept"}, MyProject.Forms.ReportOptions.SeriesFilters(0)(0).Items)
@@ -104,6 +115,18 @@ Public Class ReportTests
         Pump(Function() options.IsDisposed)
         Assert.AreEqual(1L, Scalar("SELECT COUNT(*) From MyReports"))
         Assert.AreEqual("Invoiced", Scalar("SELECT S1Name From MyReports"))
+    End Sub
+
+    <Test>
+    Public Sub DiscardDeletesTheReportOpenedWithEdit()
+        SaveReport("Sales", InvoicesAndChecks)
+        SaveReport("Costs", InvoicesAndChecks)
+        Dim options As ReportOptions = ShowReportOptions("Sales")
+        Click(options.BTN_Discard)
+        Pump(Function() options.IsDisposed)
+        Assert.AreEqual("Costs", Scalar("SELECT ReportTitle From MyReports"))
+        Assert.AreEqual(1L, Scalar("SELECT COUNT(*) From MyReports"))
+        CollectionAssert.AreEqual({"Costs", "Add New"}, MyProject.Forms.Start.DDL_Report.Items)
     End Sub
 
     <Test>
