@@ -170,6 +170,18 @@ Public Class ReportOptions
     End Sub
 
     ''' <summary>
+    ''' Deletes the report of this title and returns the command, which still holds @ReportTitle.
+    ''' </summary>
+    Private Function DeleteReport(ByVal title As String) As SqlCeCommand
+        Dim cmd As New SqlCeCommand
+        cmd.Connection = Start._conn
+        cmd.CommandText = "DELETE From MyReports Where ReportTitle = @ReportTitle"
+        cmd.Parameters.AddWithValue("@ReportTitle", title)
+        cmd.ExecuteNonQuery()
+        Return cmd
+    End Function
+
+    ''' <summary>
     ''' Replaces any report of the same title with this one, every series field set, then lists it
     ''' on Start and closes.
     ''' </summary>
@@ -180,12 +192,7 @@ Public Class ReportOptions
             Exit Sub
         End If
 
-        Dim cmd As New SqlCeCommand
-        cmd.Connection = Start._conn
-        cmd.CommandText = "DELETE From MyReports Where ReportTitle = @ReportTitle"
-        cmd.Parameters.AddWithValue("@ReportTitle", title)
-        cmd.ExecuteNonQuery()
-
+        Dim cmd As SqlCeCommand = DeleteReport(title)
         Dim columns As New List(Of String) From {"ReportTitle"}
         For n As Integer = 0 To 4
             Dim values As New List(Of String) From {SeriesName(n).Text, SeriesType(n).Text, SeriesYear(n).Text, SeriesEnabled(n).Checked.ToString}
@@ -206,13 +213,7 @@ Public Class ReportOptions
     End Sub
 
     Private Sub BTN_Discard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Discard.Click
-        Dim cmd As New SqlCeCommand
-        cmd.Connection = Start._conn
-        cmd.CommandText = "DELETE From MyReports Where ReportTitle = @ReportTitle"
-        cmd.Parameters.AddWithValue("@ReportTitle", EditTitle)
-        cmd.ExecuteNonQuery()
-        cmd.Dispose()
-
+        DeleteReport(EditTitle).Dispose()
         Start.LoadReports()
         Me.Close()
     End Sub
