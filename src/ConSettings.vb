@@ -81,11 +81,14 @@ Public Class ConSettings
             ' The empty first argument leaves the application ID blank.
             sessionManager.OpenConnection("", AppName.ToString)
             ' An empty file path makes the session use the company file that is currently open in
-            ' QuickBooks.
-            sessionManager.BeginSession("", Interop.QBFC10.ENOpenMode.omDontCare)
+            ' QuickBooks. The connection is closed even when the session fails to begin.
+            Try
+                sessionManager.BeginSession("", Interop.QBFC10.ENOpenMode.omDontCare)
 
-            sessionManager.EndSession() 'End the session we created
-            sessionManager.CloseConnection() 'disconnect from QuickBooks
+                sessionManager.EndSession() 'End the session we created
+            Finally
+                sessionManager.CloseConnection() 'disconnect from QuickBooks
+            End Try
             ' QBConOK becomes True only after the session has opened and closed. A throw from any
             ' step above leaves it False, so the Catch reports a connection error instead.
             QBConOK = True

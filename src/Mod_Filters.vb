@@ -77,9 +77,13 @@ Module Mod_Filters
             isQBConFailure = True
 
             ' The failure may have come before a connection or session existed, so errors from
-            ' these calls are ignored.
+            ' these calls are ignored, each in its own Try so that the connection is closed even
+            ' when there was no session to end.
             Try
                 SessMgr.EndSession()
+            Catch iex As Exception
+            End Try
+            Try
                 SessMgr.CloseConnection()
             Catch iex As Exception
             End Try
@@ -92,6 +96,8 @@ Module Mod_Filters
             Catch ex As Exception
                 conFailMsg = ex.Message.ToString
                 isSQLConFailure = True
+                SessMgr.EndSession()
+                SessMgr.CloseConnection()
             End Try
         End If
 
@@ -213,11 +219,6 @@ Module Mod_Filters
         Dim comm As New SqlCeCommand
         comm.Connection = thread_conn
 
-        ' Runs before anything is fetched. If the query returns a non-zero status or the run is
-        ' cancelled, MyAccounts ends up empty rather than keeping the old list.
-        comm.CommandText = "DELETE From MyAccounts"
-        comm.ExecuteNonQuery()
-
         Dim QBAccount As QBFC10.IAccountQuery = Nothing
         Dim QBARList As QBFC10.IMsgSetResponse = Nothing
         Dim QBRList As QBFC10.IResponseList = Nothing
@@ -266,7 +267,7 @@ Module Mod_Filters
                 ' Build the result dataset
                 QBRRetList = QBResponse.Detail
                 ' Count minus one is the last index. An empty list gives -1, so the loop below
-                ' runs zero times and only the earlier DELETE takes effect.
+                ' runs zero times and only the DELETE below takes effect.
                 MaxRecords = QBRRetList.Count - 1
                 Dim curOper As Double = 0.0
                 Dim curStat As String = ""
@@ -345,6 +346,11 @@ Module Mod_Filters
                 Next
             Next
 
+            ' The old list goes only now, so a cancelled run keeps it. A non-zero status still
+            ' leaves MyAccounts empty.
+            comm.CommandText = "DELETE From MyAccounts"
+            comm.ExecuteNonQuery()
+
             ' Build insertion command
             For Each oData As DataRow In ds.Tables("temp").Rows
                 ' The one command is reused for every row, so its parameters are cleared before
@@ -383,9 +389,6 @@ Module Mod_Filters
 
         Dim comm As New SqlCeCommand
         comm.Connection = thread_conn
-
-        comm.CommandText = "DELETE From MyClasses"
-        comm.ExecuteNonQuery()
 
         Dim QBClass As QBFC10.IClassQuery = Nothing
         Dim QBCRList As QBFC10.IMsgSetResponse = Nothing
@@ -490,6 +493,9 @@ Module Mod_Filters
                 Next
             Next
 
+            comm.CommandText = "DELETE From MyClasses"
+            comm.ExecuteNonQuery()
+
             ' Build insertion command
             For Each oData As DataRow In ds.Tables("temp").Rows
                 comm.Parameters.Clear()
@@ -524,9 +530,6 @@ Module Mod_Filters
 
         Dim comm As New SqlCeCommand
         comm.Connection = thread_conn
-
-        comm.CommandText = "DELETE From MyEntities"
-        comm.ExecuteNonQuery()
 
         Dim QBEntity As QBFC10.IEntityQuery = Nothing
         Dim QBERList As QBFC10.IMsgSetResponse = Nothing
@@ -662,6 +665,9 @@ Module Mod_Filters
                 Next
             Next
 
+            comm.CommandText = "DELETE From MyEntities"
+            comm.ExecuteNonQuery()
+
             ' Build insertion command
             For Each oData As DataRow In ds.Tables("temp").Rows
                 comm.Parameters.Clear()
@@ -697,9 +703,6 @@ Module Mod_Filters
 
         Dim comm As New SqlCeCommand
         comm.Connection = thread_conn
-
-        comm.CommandText = "DELETE From MyItems"
-        comm.ExecuteNonQuery()
 
         Dim QBItem As QBFC10.IItemQuery = Nothing
         Dim QBIRList As QBFC10.IMsgSetResponse = Nothing
@@ -898,6 +901,9 @@ Module Mod_Filters
                     End If
                 Next
             Next
+
+            comm.CommandText = "DELETE From MyItems"
+            comm.ExecuteNonQuery()
 
             ' Build insertion command
             For Each oData As DataRow In ds.Tables("temp").Rows

@@ -119,60 +119,63 @@ Module Mod_SeriesBuilder
         Dim dr As SqlCeDataReader = cmd.ExecuteReader
         ' If several rows match, the last one wins. If none match, the series variables keep
         ' whatever an earlier call set, since they are module level and never reset.
-        While dr.Read = True
-            'if record isn't nothing then set vars
+        Try
+            While dr.Read = True
+                'if record isn't null then set vars, else the value that leaves a series off or unfiltered
 
-            If dr.Item(2) IsNot Nothing Then s1name = dr.Item(2).ToString
-            If dr.Item(3) IsNot Nothing Then s1type = dr.Item(3).ToString
-            If dr.Item(4) IsNot Nothing Then s1year = dr.Item(4).ToString
-            ' The text is converted to Boolean, so this column must hold a value such as True or
-            ' False.
-            If dr.Item(5) IsNot Nothing Then s1enabled = dr.Item(5).ToString
-            If dr.Item(6) IsNot Nothing Then s1account = dr.Item(6).ToString
-            If dr.Item(7) IsNot Nothing Then s1class = dr.Item(7).ToString
-            If dr.Item(8) IsNot Nothing Then s1entity = dr.Item(8).ToString
-            If dr.Item(9) IsNot Nothing Then s1item = dr.Item(9).ToString
+                If dr.Item(2) IsNot DBNull.Value Then s1name = dr.Item(2).ToString Else s1name = ""
+                If dr.Item(3) IsNot DBNull.Value Then s1type = dr.Item(3).ToString Else s1type = ""
+                If dr.Item(4) IsNot DBNull.Value Then s1year = dr.Item(4).ToString Else s1year = ""
+                ' The text is converted to Boolean, so this column must hold a value such as True or
+                ' False, or be NULL.
+                If dr.Item(5) IsNot DBNull.Value Then s1enabled = dr.Item(5).ToString Else s1enabled = False
+                If dr.Item(6) IsNot DBNull.Value Then s1account = dr.Item(6).ToString Else s1account = "All Accounts"
+                If dr.Item(7) IsNot DBNull.Value Then s1class = dr.Item(7).ToString Else s1class = "All Classes"
+                If dr.Item(8) IsNot DBNull.Value Then s1entity = dr.Item(8).ToString Else s1entity = "All Entities"
+                If dr.Item(9) IsNot DBNull.Value Then s1item = dr.Item(9).ToString Else s1item = "All Items"
 
-            If dr.Item(10) IsNot Nothing Then s2name = dr.Item(10).ToString
-            If dr.Item(11) IsNot Nothing Then s2type = dr.Item(11).ToString
-            If dr.Item(12) IsNot Nothing Then s2year = dr.Item(12).ToString
-            If dr.Item(13) IsNot Nothing Then s2enabled = dr.Item(13).ToString
-            If dr.Item(14) IsNot Nothing Then s2account = dr.Item(14).ToString
-            If dr.Item(15) IsNot Nothing Then s2class = dr.Item(15).ToString
-            If dr.Item(16) IsNot Nothing Then s2entity = dr.Item(16).ToString
-            If dr.Item(17) IsNot Nothing Then s2item = dr.Item(17).ToString
+                If dr.Item(10) IsNot DBNull.Value Then s2name = dr.Item(10).ToString Else s2name = ""
+                If dr.Item(11) IsNot DBNull.Value Then s2type = dr.Item(11).ToString Else s2type = ""
+                If dr.Item(12) IsNot DBNull.Value Then s2year = dr.Item(12).ToString Else s2year = ""
+                If dr.Item(13) IsNot DBNull.Value Then s2enabled = dr.Item(13).ToString Else s2enabled = False
+                If dr.Item(14) IsNot DBNull.Value Then s2account = dr.Item(14).ToString Else s2account = "All Accounts"
+                If dr.Item(15) IsNot DBNull.Value Then s2class = dr.Item(15).ToString Else s2class = "All Classes"
+                If dr.Item(16) IsNot DBNull.Value Then s2entity = dr.Item(16).ToString Else s2entity = "All Entities"
+                If dr.Item(17) IsNot DBNull.Value Then s2item = dr.Item(17).ToString Else s2item = "All Items"
 
-            If dr.Item(18) IsNot Nothing Then s3name = dr.Item(18).ToString
-            If dr.Item(19) IsNot Nothing Then s3type = dr.Item(19).ToString
-            If dr.Item(20) IsNot Nothing Then s3year = dr.Item(20).ToString
-            If dr.Item(21) IsNot Nothing Then s3enabled = dr.Item(21).ToString
-            If dr.Item(22) IsNot Nothing Then s3account = dr.Item(22).ToString
-            If dr.Item(23) IsNot Nothing Then s3class = dr.Item(23).ToString
-            If dr.Item(24) IsNot Nothing Then s3entity = dr.Item(24).ToString
-            If dr.Item(25) IsNot Nothing Then s3item = dr.Item(25).ToString
+                If dr.Item(18) IsNot DBNull.Value Then s3name = dr.Item(18).ToString Else s3name = ""
+                If dr.Item(19) IsNot DBNull.Value Then s3type = dr.Item(19).ToString Else s3type = ""
+                If dr.Item(20) IsNot DBNull.Value Then s3year = dr.Item(20).ToString Else s3year = ""
+                If dr.Item(21) IsNot DBNull.Value Then s3enabled = dr.Item(21).ToString Else s3enabled = False
+                If dr.Item(22) IsNot DBNull.Value Then s3account = dr.Item(22).ToString Else s3account = "All Accounts"
+                If dr.Item(23) IsNot DBNull.Value Then s3class = dr.Item(23).ToString Else s3class = "All Classes"
+                If dr.Item(24) IsNot DBNull.Value Then s3entity = dr.Item(24).ToString Else s3entity = "All Entities"
+                If dr.Item(25) IsNot DBNull.Value Then s3item = dr.Item(25).ToString Else s3item = "All Items"
 
-            If dr.Item(26) IsNot Nothing Then s4name = dr.Item(26).ToString
-            If dr.Item(27) IsNot Nothing Then s4type = dr.Item(27).ToString
-            If dr.Item(28) IsNot Nothing Then s4year = dr.Item(28).ToString
-            If dr.Item(29) IsNot Nothing Then s4enabled = dr.Item(29).ToString
-            If dr.Item(30) IsNot Nothing Then s4account = dr.Item(30).ToString
-            If dr.Item(31) IsNot Nothing Then s4class = dr.Item(31).ToString
-            If dr.Item(32) IsNot Nothing Then s4entity = dr.Item(32).ToString
-            If dr.Item(33) IsNot Nothing Then s4item = dr.Item(33).ToString
+                If dr.Item(26) IsNot DBNull.Value Then s4name = dr.Item(26).ToString Else s4name = ""
+                If dr.Item(27) IsNot DBNull.Value Then s4type = dr.Item(27).ToString Else s4type = ""
+                If dr.Item(28) IsNot DBNull.Value Then s4year = dr.Item(28).ToString Else s4year = ""
+                If dr.Item(29) IsNot DBNull.Value Then s4enabled = dr.Item(29).ToString Else s4enabled = False
+                If dr.Item(30) IsNot DBNull.Value Then s4account = dr.Item(30).ToString Else s4account = "All Accounts"
+                If dr.Item(31) IsNot DBNull.Value Then s4class = dr.Item(31).ToString Else s4class = "All Classes"
+                If dr.Item(32) IsNot DBNull.Value Then s4entity = dr.Item(32).ToString Else s4entity = "All Entities"
+                If dr.Item(33) IsNot DBNull.Value Then s4item = dr.Item(33).ToString Else s4item = "All Items"
 
-            If dr.Item(34) IsNot Nothing Then s5name = dr.Item(34).ToString
-            If dr.Item(35) IsNot Nothing Then s5type = dr.Item(35).ToString
-            If dr.Item(36) IsNot Nothing Then s5year = dr.Item(36).ToString
-            If dr.Item(37) IsNot Nothing Then s5enabled = dr.Item(37).ToString
-            If dr.Item(38) IsNot Nothing Then s5account = dr.Item(38).ToString
-            If dr.Item(39) IsNot Nothing Then s5class = dr.Item(39).ToString
-            If dr.Item(40) IsNot Nothing Then s5entity = dr.Item(40).ToString
-            If dr.Item(41) IsNot Nothing Then s5item = dr.Item(41).ToString
+                If dr.Item(34) IsNot DBNull.Value Then s5name = dr.Item(34).ToString Else s5name = ""
+                If dr.Item(35) IsNot DBNull.Value Then s5type = dr.Item(35).ToString Else s5type = ""
+                If dr.Item(36) IsNot DBNull.Value Then s5year = dr.Item(36).ToString Else s5year = ""
+                If dr.Item(37) IsNot DBNull.Value Then s5enabled = dr.Item(37).ToString Else s5enabled = False
+                If dr.Item(38) IsNot DBNull.Value Then s5account = dr.Item(38).ToString Else s5account = "All Accounts"
+                If dr.Item(39) IsNot DBNull.Value Then s5class = dr.Item(39).ToString Else s5class = "All Classes"
+                If dr.Item(40) IsNot DBNull.Value Then s5entity = dr.Item(40).ToString Else s5entity = "All Entities"
+                If dr.Item(41) IsNot DBNull.Value Then s5item = dr.Item(41).ToString Else s5item = "All Items"
 
-        End While
-        'dispose of series processing connections
-        cmd.Dispose()
-        dr.Dispose()
+            End While
+        Finally
+            'dispose of series processing connections, also when a value cannot be read
+            cmd.Dispose()
+            dr.Dispose()
+        End Try
 
     End Sub
 #End Region
@@ -226,7 +229,11 @@ Module Mod_SeriesBuilder
                 Start.PBAR_1.Visible = False
                 Start.isReportBuildUnderway = False
                 msgSetRq.ClearRequests()
-                SessMgr.EndSession()
+                ' Without a session EndSession throws, and the connection must still be closed.
+                Try
+                    SessMgr.EndSession()
+                Catch
+                End Try
                 SessMgr.CloseConnection()
                 worker.Dispose()
             Catch 'there is no thread to terminate so do nothing but quit the Sub
@@ -242,6 +249,8 @@ Module Mod_SeriesBuilder
             Catch ex As Exception
                 conFailMsg = ex.Message.ToString
                 isSQLConFailure = True
+                SessMgr.EndSession()
+                SessMgr.CloseConnection()
             End Try
         End If
 
@@ -260,12 +269,24 @@ Module Mod_SeriesBuilder
             MessageBox.Show("TranxTracker failed to establish a connection with its backend data file and is unable to proceed with your export. " & _
             "If this issue persists after restarting TranxTracker, please reinstall TranxTracker to restore its data file." & vbCrLf & vbCrLf & _
             "Details: " & conFailMsg, "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Start.ReportBuildCancelled()
         End If
 
         'if there are no connection issues proceed
         If Not isQBConFailure And Not isSQLConFailure Then
-            'call prep series data method
-            PrepSeriesData(Start.DDL_Report.SelectedItem.ToString)
+            'call prep series data method; if it fails, release what was opened above and stop
+            Try
+                PrepSeriesData(Start.DDL_Report.SelectedItem.ToString)
+            Catch ex As Exception
+                domains.Tables.Clear()
+                thread_conn.Close()
+                msgSetRq.ClearRequests()
+                SessMgr.EndSession()
+                SessMgr.CloseConnection()
+                MessageBox.Show("TranxTracker encountered the following error while building your report:" & vbCrLf & vbCrLf & ex.Message, "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Start.ReportBuildCancelled()
+                Exit Sub
+            End Try
             'set eval vs full mode here before report generation
             If Start.isAppEval = False Then
                 appDetailState = "Full"

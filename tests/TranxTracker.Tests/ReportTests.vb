@@ -98,6 +98,28 @@ Public Class ReportTests
     End Sub
 
     <Test>
+    Public Sub CancellingTheSyncKeepsTheStoredLists()
+        Dim company As New XElement("Company")
+        For i As Integer = 1 To 5000
+            company.Add(New XElement("Account", New XAttribute("ListID", i), New XAttribute("FullName", "Account " & i.ToString)))
+        Next
+        Dim bigCompany As String = Path.Combine(Path.GetDirectoryName(DataFile), "big.xml")
+        company.Save(bigCompany)
+        OpenCompany(bigCompany)
+        Dim options As ReportOptions = ShowReportOptions("")
+        Dim tables() As String = {"MyAccounts", "MyClasses", "MyEntities", "MyItems"}
+        For Each table As String In tables
+            Exec("INSERT INTO " & table & " VALUES ('1', 'Kept')")
+        Next
+        Click(options.BTN_Sync)
+        Mod_Filters.AbortBW()
+        Pump(Function() options.BTN_Sync.Enabled)
+        For Each table As String In tables
+            Assert.AreEqual(1L, Scalar("SELECT COUNT(*) From " & table), table)
+        Next
+    End Sub
+
+    <Test>
     Public Sub SavingAReportStoresOneRowUnderItsTitleAndEditShowsIt()
         SaveReport("Sales", InvoicesAndChecks)
         Assert.AreEqual(1L, Scalar("SELECT COUNT(*) From MyReports Where ReportTitle = 'Sales'"))
@@ -156,6 +178,18 @@ Public Class ReportTests
         SaveReport("Filtered", New String() {"All", "All Transactions", "2023", account, entity})
         RunReport("Filtered", True)
         Assert.AreEqual(rows, SeriesRows())
+    End Sub
+
+    ''' <summary>Columns left NULL keep a series off and unfiltered; a value that cannot be read stops only that run.</summary>
+    <Test>
+    Public Sub ABadSavedValueStopsOnlyItsRunAndNullColumnsAreOffAndUnfiltered()
+        Exec("INSERT INTO MyReports (ReportTitle, S1Name, S1Type, S1Year, S1Enabled) VALUES ('Sales', 'Invoices', 'Invoice', '2023', 'Yes please')")
+        Dim start As Start = RunReport("Sales", True)
+        ExpectMessage("error while building your report")
+        Assert.IsTrue(start.LBL_Start.Enabled)
+        Exec("UPDATE MyReports SET S1Enabled = 'True'")
+        RunReport("Sales", True)
+        Assert.AreEqual(4L, SeriesRows())
     End Sub
 
     <Test>
