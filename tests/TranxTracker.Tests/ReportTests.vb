@@ -61,6 +61,14 @@ Public Class ReportTests
         Return start
     End Function
 
+    ''' <summary>Saves a company file of the given number of records beside the data file.</summary>
+    Private Function SaveBigCompany(ByVal count As Integer, ByVal record As Func(Of Integer, XElement)) As String
+        Dim bigCompany As String = Path.Combine(Path.GetDirectoryName(DataFile), "big.xml")
+        Dim company As New XElement("Company", Enumerable.Range(1, count).Select(record))
+        company.Save(bigCompany)
+        Return bigCompany
+    End Function
+
     Private Function SeriesRows() As Long
         Return CLng(Scalar("SELECT COUNT(*) From MySeriesData"))
     End Function
@@ -99,13 +107,7 @@ Public Class ReportTests
 
     <Test>
     Public Sub CancellingTheSyncKeepsTheStoredLists()
-        Dim company As New XElement("Company")
-        For i As Integer = 1 To 5000
-            company.Add(New XElement("Account", New XAttribute("ListID", i), New XAttribute("FullName", "Account " & i.ToString)))
-        Next
-        Dim bigCompany As String = Path.Combine(Path.GetDirectoryName(DataFile), "big.xml")
-        company.Save(bigCompany)
-        OpenCompany(bigCompany)
+        OpenCompany(SaveBigCompany(5000, Function(i) New XElement("Account", New XAttribute("ListID", i), New XAttribute("FullName", "Account " & i.ToString))))
         Dim options As ReportOptions = ShowReportOptions("")
         Dim tables() As String = {"MyAccounts", "MyClasses", "MyEntities", "MyItems"}
         For Each table As String In tables
@@ -194,13 +196,8 @@ Public Class ReportTests
 
     <Test>
     Public Sub StopCancelsTheRunAndWritesNothing()
-        Dim company As New XElement("Company")
-        For i As Integer = 1 To 20000
-            company.Add(New XElement("Transaction", New XAttribute("TxnID", i), New XAttribute("TxnType", "Invoice"),
-                New XAttribute("TxnDate", "2023-05-01"), New XAttribute("AccountRef", "Sales"), New XAttribute("Amount", "1.00")))
-        Next
-        Dim bigCompany As String = Path.Combine(Path.GetDirectoryName(DataFile), "big.xml")
-        company.Save(bigCompany)
+        Dim bigCompany As String = SaveBigCompany(20000, Function(i) New XElement("Transaction", New XAttribute("TxnID", i), New XAttribute("TxnType", "Invoice"),
+            New XAttribute("TxnDate", "2023-05-01"), New XAttribute("AccountRef", "Sales"), New XAttribute("Amount", "1.00")))
         SaveReport("Sales", InvoicesAndChecks)
         OpenCompany(bigCompany)
         Dim start As Start = MyProject.Forms.Start
