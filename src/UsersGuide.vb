@@ -65,10 +65,10 @@ Public Class UsersGuide
                     ' "A" therefore becomes "A", CR LF, CR LF, which leaves one blank line between
                     ' paragraphs.
                     sb.AppendLine("")
-                    sb.AppendLine("Welcome to TranxTracker!" + Chr(13) + Chr(10))
-                    sb.AppendLine("In this step-by-step tutorial, we'll walk you through connecting to QuickBooks and building your first custom report." + Chr(13) + Chr(10))
-                    sb.AppendLine("Before we get started, please open a Company File in QuickBooks.  Once your Company File is open, acknowledge any dialog boxes or reminders QuickBooks may have displayed." + Chr(13) + Chr(10))
-                    sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                    sb.AppendLine("Welcome to TranxTracker!" + vbCrLf)
+                    sb.AppendLine("In this step-by-step tutorial, we'll walk you through connecting to QuickBooks and building your first custom report." + vbCrLf)
+                    sb.AppendLine("Before we get started, please open a Company File in QuickBooks.  Once your Company File is open, acknowledge any dialog boxes or reminders QuickBooks may have displayed." + vbCrLf)
+                    sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                     ' The header page number is the zero-based index plus one. The total must
                     ' match the count in the topic list item and the highest index handled in
                     ' LNK_Next_LinkClicked (9 for 10 pages).
@@ -79,11 +79,11 @@ Public Class UsersGuide
                 Case "1"
                     PictureBox1.BackgroundImage = My.Resources.HelpImg10
                     sb.AppendLine("")
-                    sb.AppendLine("There is no limit to the number of reports you can build using TranxTracker, and each report you build is automatically added to your report lineup for future use." + Chr(13) + Chr(10))
-                    sb.AppendLine("New reports can be added at will by clicking Add New in the My Reports list." + Chr(13) + Chr(10))
-                    sb.AppendLine("Click the Start button to run the selected report against the currently open Company File." + Chr(13) + Chr(10))
-                    sb.AppendLine("Click the Edit button to modify or discard the selected report." + Chr(13) + Chr(10))
-                    sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                    sb.AppendLine("There is no limit to the number of reports you can build using TranxTracker, and each report you build is automatically added to your report lineup for future use." + vbCrLf)
+                    sb.AppendLine("New reports can be added at will by clicking Add New in the My Reports list." + vbCrLf)
+                    sb.AppendLine("Click the Start button to run the selected report against the currently open Company File." + vbCrLf)
+                    sb.AppendLine("Click the Edit button to modify or discard the selected report." + vbCrLf)
+                    sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                     GroupBox1.Text = "Report Construction - Page 1 of 3"
                     LNK_Previous.Enabled = False
                 Case "2"
@@ -92,23 +92,23 @@ Public Class UsersGuide
                     ' setting when returning here.
                     PictureBox1.BackgroundImageLayout = ImageLayout.Zoom
                     sb.AppendLine("")
-                    sb.AppendLine("TranxTracker's interactive report surface is comprised of a primary report and a series of secondary reports." + Chr(13) + Chr(10))
-                    sb.AppendLine("The primary report plots each enabled series as a separate trendline.  Each series is broken down by monthly totals called datapoints." + Chr(13) + Chr(10))
-                    sb.AppendLine("Move your mouse over a datapoint for summary detail or click any datapoint to redraw secondary reports with relevant detail.  Click a series name in the legend to redraw the selected series as a column chart; this will make selection easier when datapoints are grouped close together." + Chr(13) + Chr(10))
-                    sb.AppendLine("The secondary report displays a breakdown by day, entity and account for a selected series and timeframe." + Chr(13) + Chr(10))
-                    sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                    sb.AppendLine("TranxTracker's interactive report surface is comprised of a primary report and a series of secondary reports." + vbCrLf)
+                    sb.AppendLine("The primary report plots each enabled series as a separate trendline.  Each series is broken down by monthly totals called datapoints." + vbCrLf)
+                    sb.AppendLine("Move your mouse over a datapoint for summary detail or click any datapoint to redraw secondary reports with relevant detail.  Click a series name in the legend to redraw the selected series as a column chart; this will make selection easier when datapoints are grouped close together." + vbCrLf)
+                    sb.AppendLine("The secondary report displays a breakdown by day, entity and account for a selected series and timeframe." + vbCrLf)
+                    sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                     GroupBox1.Text = "Report Surface - Page 1 of 2"
                     LNK_Previous.Enabled = False
                 Case "3"
                     PictureBox1.BackgroundImage = My.Resources.HelpImg30
                     sb.AppendLine("")
-                    sb.AppendLine("Here are five common causes of connection failure along with recommended troubleshooting steps:" + Chr(13) + Chr(10))
-                    sb.AppendLine("1. TranxTracker is designed to communicate with a variety of QuickBooks versions (see image to the right) but does not currently support online, Mac or Reckon-branded versions (AU/OZ)." + Chr(13) + Chr(10))
-                    sb.AppendLine("2. TranxTracker requires an up-to-date QuickBooks connectivity framework (QBFC 10.0 or later).  Use Add/Remove Programs to determine whether or not QBFC10 is installed on your machine.  If not installed, you can download Intuit's 8mb installer from the following URL:" + Chr(13) + Chr(10))
-                    sb.AppendLine("http://www.contoso-software.example/downloads/framework10.zip" + Chr(13) + Chr(10))
-                    sb.AppendLine("3. Before processing a connection request from TranxTracker, confirm that a Company File is open in QuickBooks and acknowledge all dialog boxes or reminders QuickBooks may have displayed." + Chr(13) + Chr(10))
-                    sb.AppendLine("4. If your QuickBooks user account does not have sufficient privileges to OK a connection request, retry your connection request using a QuickBooks Admin account." + Chr(13) + Chr(10))
-                    sb.AppendLine("5. Check your Company File's integrated application settings to confirm that communication is permitted.  To access integrated application settings in QuickBooks, open the Edit/Preferences menu, click Integrated Applications then select the Company Preferences tab." + Chr(13) + Chr(10))
+                    sb.AppendLine("Here are five common causes of connection failure along with recommended troubleshooting steps:" + vbCrLf)
+                    sb.AppendLine("1. TranxTracker is designed to communicate with a variety of QuickBooks versions (see image to the right) but does not currently support online, Mac or Reckon-branded versions (AU/OZ)." + vbCrLf)
+                    sb.AppendLine("2. TranxTracker requires an up-to-date QuickBooks connectivity framework (QBFC 10.0 or later).  Use Add/Remove Programs to determine whether or not QBFC10 is installed on your machine.  If not installed, you can download Intuit's 8mb installer from the following URL:" + vbCrLf)
+                    sb.AppendLine("http://www.contoso-software.example/downloads/framework10.zip" + vbCrLf)
+                    sb.AppendLine("3. Before processing a connection request from TranxTracker, confirm that a Company File is open in QuickBooks and acknowledge all dialog boxes or reminders QuickBooks may have displayed." + vbCrLf)
+                    sb.AppendLine("4. If your QuickBooks user account does not have sufficient privileges to OK a connection request, retry your connection request using a QuickBooks Admin account." + vbCrLf)
+                    sb.AppendLine("5. Check your Company File's integrated application settings to confirm that communication is permitted.  To access integrated application settings in QuickBooks, open the Edit/Preferences menu, click Integrated Applications then select the Company Preferences tab." + vbCrLf)
                     sb.AppendLine("Should you continue to experience connection failure after checking the above items, email your error message to support@contoso-software.example. We'll be glad to assist you.")
                     GroupBox1.Text = "Connection Troubleshooting"
                     ' Single-page topics hide both links, and LBL_CurPage stays "0" for them.
@@ -117,10 +117,10 @@ Public Class UsersGuide
                 Case "4"
                     PictureBox1.BackgroundImage = My.Resources.HelpImg40
                     sb.AppendLine("")
-                    sb.AppendLine("Unlicensed installations of TranxTracker can be used indefinitely but will render partial report detail until licensed.  User's licenses for TranxTracker are available for purchase at www.contoso-software.example and are delivered electronically in the form of a license key." + Chr(13) + Chr(10))
-                    sb.AppendLine("To unlock full report detail, simply enter your license key when TranxTracker is started." + Chr(13) + Chr(10))
-                    sb.AppendLine("A user's license is not limited to a specific machine, but can only be active on one machine at a time.  Deactivating a license frees it for use elsewhere (either new or existing installations)." + Chr(13) + Chr(10))
-                    sb.AppendLine("Additionally, a license key can be used with future versions of TranxTracker." + Chr(13) + Chr(10))
+                    sb.AppendLine("Unlicensed installations of TranxTracker can be used indefinitely but will render partial report detail until licensed.  User's licenses for TranxTracker are available for purchase at www.contoso-software.example and are delivered electronically in the form of a license key." + vbCrLf)
+                    sb.AppendLine("To unlock full report detail, simply enter your license key when TranxTracker is started." + vbCrLf)
+                    sb.AppendLine("A user's license is not limited to a specific machine, but can only be active on one machine at a time.  Deactivating a license frees it for use elsewhere (either new or existing installations)." + vbCrLf)
+                    sb.AppendLine("Additionally, a license key can be used with future versions of TranxTracker." + vbCrLf)
                     sb.AppendLine("Use the File/Registration menu to check for update availability or to transfer your license key between machines.")
                     GroupBox1.Text = "License Information"
                     LNK_Next.Visible = False
@@ -128,8 +128,8 @@ Public Class UsersGuide
                 Case "5"
                     PictureBox1.BackgroundImage = My.Resources.HelpImg50
                     sb.AppendLine("")
-                    sb.AppendLine("Feel free to contact us anytime at support@contoso-software.example.  We value your feedback and won't send you a bill for tech support." + Chr(13) + Chr(10))
-                    sb.AppendLine("Thanks again for choosing Contoso Software for your QuickBooks integration needs." + Chr(13) + Chr(10))
+                    sb.AppendLine("Feel free to contact us anytime at support@contoso-software.example.  We value your feedback and won't send you a bill for tech support." + vbCrLf)
+                    sb.AppendLine("Thanks again for choosing Contoso Software for your QuickBooks integration needs." + vbCrLf)
                     sb.AppendLine("Visit us online anytime at www.contoso-software.example for additional information about TranxTracker and other Contoso products.")
                     GroupBox1.Text = "Support and Feedback"
                     LNK_Next.Visible = False
@@ -182,76 +182,76 @@ Public Class UsersGuide
                         Case "1"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg01
                             sb.AppendLine("")
-                            sb.AppendLine("Each time you run a report, TranxTracker will query QuickBooks for records relevant to the report at hand." + Chr(13) + Chr(10))
-                            sb.AppendLine("In order to communicate with QuickBooks, TranxTracker (like any other integrated application) requires an approved connection with your QuickBooks Company File." + Chr(13) + Chr(10))
-                            sb.AppendLine("To setup a connection, please access Connection Settings from the File menu." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Each time you run a report, TranxTracker will query QuickBooks for records relevant to the report at hand." + vbCrLf)
+                            sb.AppendLine("In order to communicate with QuickBooks, TranxTracker (like any other integrated application) requires an approved connection with your QuickBooks Company File." + vbCrLf)
+                            sb.AppendLine("To setup a connection, please access Connection Settings from the File menu." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 2 of 10"
                         Case "2"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg02
                             sb.AppendLine("")
-                            sb.AppendLine("From the Connection Settings window, please select the QuickBooks version you're using then enter a connection name (any name will do). " + Chr(13) + Chr(10))
-                            sb.AppendLine("Next, click the Test Connection button.  TranxTracker will ping the currently open Company File; in response, QuickBooks will open and display a permissions window. " + Chr(13) + Chr(10))
-                            sb.AppendLine("If clicking Test Connection resulted in an error, please select the 'Connection Troubleshooting' help topic above.  Otherwise, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("From the Connection Settings window, please select the QuickBooks version you're using then enter a connection name (any name will do). " + vbCrLf)
+                            sb.AppendLine("Next, click the Test Connection button.  TranxTracker will ping the currently open Company File; in response, QuickBooks will open and display a permissions window. " + vbCrLf)
+                            sb.AppendLine("If clicking Test Connection resulted in an error, please select the 'Connection Troubleshooting' help topic above.  Otherwise, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 3 of 10"
                         Case "3"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg03
                             PictureBox1.BackgroundImageLayout = ImageLayout.Zoom
                             sb.AppendLine("")
-                            sb.AppendLine("QuickBooks uses a permissions window to ask you whether or not (and to what degree) it is permitted to communicate with a given integrated application." + Chr(13) + Chr(10))
-                            sb.AppendLine("Check the second radio button if you wish to be prompted with this permissions window each time TranxTracker runs a report.  Otherwise, check the third radio button (recommended)." + Chr(13) + Chr(10))
-                            sb.AppendLine("Leave the final checkbox unchecked, click Continue then acknowledge any subsequent messages." + Chr(13) + Chr(10))
-                            sb.AppendLine("When finished, return to TranxTracker and click the Save Settings button." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("QuickBooks uses a permissions window to ask you whether or not (and to what degree) it is permitted to communicate with a given integrated application." + vbCrLf)
+                            sb.AppendLine("Check the second radio button if you wish to be prompted with this permissions window each time TranxTracker runs a report.  Otherwise, check the third radio button (recommended)." + vbCrLf)
+                            sb.AppendLine("Leave the final checkbox unchecked, click Continue then acknowledge any subsequent messages." + vbCrLf)
+                            sb.AppendLine("When finished, return to TranxTracker and click the Save Settings button." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 4 of 10"
                         Case "4"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg04
                             sb.AppendLine("")
-                            sb.AppendLine("Now that we've setup a connection, we're ready to build a new report." + Chr(13) + Chr(10))
-                            sb.AppendLine("Click 'Add New' using the My Reports list located in the upper righthand corner of TranxTracker's main window." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now that we've setup a connection, we're ready to build a new report." + vbCrLf)
+                            sb.AppendLine("Click 'Add New' using the My Reports list located in the upper righthand corner of TranxTracker's main window." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 5 of 10"
                         Case "5"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg05
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker supports thousands of plausible reporting scenarios and automatically stores all assembled reports for your future use." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we'll assemble a simple report comparing estimate and invoice totals for a given year." + Chr(13) + Chr(10))
-                            sb.AppendLine("First, enter a name for your report using the Report Title field located at the top right of the report construction window.  The report name you choose will be listed in your report lineup and will appear at the top of your report once rendered." + Chr(13) + Chr(10))
-                            sb.AppendLine("TranxTracker's filter system enables you to analyze the performance of individual entities, accounts, classes or products/services.  We'll discuss the filter system in detail under the help topic 'Report Construction'." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we won't use filters as we're interested strictly in transaction totals." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker supports thousands of plausible reporting scenarios and automatically stores all assembled reports for your future use." + vbCrLf)
+                            sb.AppendLine("In this example, we'll assemble a simple report comparing estimate and invoice totals for a given year." + vbCrLf)
+                            sb.AppendLine("First, enter a name for your report using the Report Title field located at the top right of the report construction window.  The report name you choose will be listed in your report lineup and will appear at the top of your report once rendered." + vbCrLf)
+                            sb.AppendLine("TranxTracker's filter system enables you to analyze the performance of individual entities, accounts, classes or products/services.  We'll discuss the filter system in detail under the help topic 'Report Construction'." + vbCrLf)
+                            sb.AppendLine("In this example, we won't use filters as we're interested strictly in transaction totals." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 6 of 10"
                         Case "6"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg06
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker groups report results by 'series' for comparative analysis.  For instance, you can compare activities from different customers within a single report by assigning a series to represent each customer." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we'll use one series to represent invoice totals and another to represent estimate totals for the same period." + Chr(13) + Chr(10))
-                            sb.AppendLine("Under the 'Series 1' tab, enter a name for your series then select a tranaction type and year." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker groups report results by 'series' for comparative analysis.  For instance, you can compare activities from different customers within a single report by assigning a series to represent each customer." + vbCrLf)
+                            sb.AppendLine("In this example, we'll use one series to represent invoice totals and another to represent estimate totals for the same period." + vbCrLf)
+                            sb.AppendLine("Under the 'Series 1' tab, enter a name for your series then select a tranaction type and year." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 7 of 10"
                         Case "7"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg07
                             sb.AppendLine("")
-                            sb.AppendLine("Now, tab over to 'Series 2' and enter a name for your second series." + Chr(13) + Chr(10))
-                            sb.AppendLine("Select a transaction type and period, then check the 'Enabled' checkbox." + Chr(13) + Chr(10))
-                            sb.AppendLine("Once satisfied with your selections, click the Save button located at the bottom right of the report construction window (not shown)." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now, tab over to 'Series 2' and enter a name for your second series." + vbCrLf)
+                            sb.AppendLine("Select a transaction type and period, then check the 'Enabled' checkbox." + vbCrLf)
+                            sb.AppendLine("Once satisfied with your selections, click the Save button located at the bottom right of the report construction window (not shown)." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 8 of 10"
                         Case "8"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg08
                             sb.AppendLine("")
-                            sb.AppendLine("Now that you've assembled a new report, you're ready to run it against your QuickBooks Company File." + Chr(13) + Chr(10))
-                            sb.AppendLine("Locate and select your report using the My Reports list.  Once selected, click Start to run your report." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now that you've assembled a new report, you're ready to run it against your QuickBooks Company File." + vbCrLf)
+                            sb.AppendLine("Locate and select your report using the My Reports list.  Once selected, click Start to run your report." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 9 of 10"
                         Case "9"
                             ' The last page shows the same image as page 0.
                             PictureBox1.BackgroundImage = My.Resources.HelpImg00
                             sb.AppendLine("")
-                            sb.AppendLine("That's it!" + Chr(13) + Chr(10))
-                            sb.AppendLine("TranxTracker will render your report results in an interactive, graphical report surface." + Chr(13) + Chr(10))
-                            sb.AppendLine("For a closer look at TranxTracker's report controls and methods, check out the 'Report Surface' help topic above (recommended)." + Chr(13) + Chr(10))
-                            sb.AppendLine("You can return to the User's Guide at any time by opening the Help Menu." + Chr(13) + Chr(10))
+                            sb.AppendLine("That's it!" + vbCrLf)
+                            sb.AppendLine("TranxTracker will render your report results in an interactive, graphical report surface." + vbCrLf)
+                            sb.AppendLine("For a closer look at TranxTracker's report controls and methods, check out the 'Report Surface' help topic above (recommended)." + vbCrLf)
+                            sb.AppendLine("You can return to the User's Guide at any time by opening the Help Menu." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 10 of 10"
                             ' On the last page Next is disabled, while Previous stays enabled from
                             ' the reset above.
@@ -266,19 +266,19 @@ Public Class UsersGuide
                         Case "1"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg12
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker reports are created, modified or discarded using the report construction window." + Chr(13) + Chr(10))
-                            sb.AppendLine("Reports can be run against any type of QuickBooks transaction and can include multiple series for comparative analysis." + Chr(13) + Chr(10))
-                            sb.AppendLine("To build a single-series report, assign a transaction type and period of interest under the 'Series 1' tab." + Chr(13) + Chr(10))
-                            sb.AppendLine("To build a comparative report, use the additional tabs to analyze up to five different series simultaneously.  Multi-series reports support thousands of possible scenarios and are useful in spotting and analyzing correlative trends." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker reports are created, modified or discarded using the report construction window." + vbCrLf)
+                            sb.AppendLine("Reports can be run against any type of QuickBooks transaction and can include multiple series for comparative analysis." + vbCrLf)
+                            sb.AppendLine("To build a single-series report, assign a transaction type and period of interest under the 'Series 1' tab." + vbCrLf)
+                            sb.AppendLine("To build a comparative report, use the additional tabs to analyze up to five different series simultaneously.  Multi-series reports support thousands of possible scenarios and are useful in spotting and analyzing correlative trends." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Report Construction - Page 2 of 3"
                         Case "2"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg13
                             sb.AppendLine("")
-                            sb.AppendLine("Filters can be used to restrict any series in your report to an individual account, class, entity, item or any combination thereof." + Chr(13) + Chr(10))
-                            sb.AppendLine("Filters provide for a useful way to analyze trends occurring within the same transaction type and period, such as 'top three reports' which plot the performance of different customers, products/services, etc." + Chr(13) + Chr(10))
-                            sb.AppendLine("To apply a filter to a given series, first click 'Sync Filters' (not shown).  This will update your filter lists with up-to-date detail from your Company File.  Once your filter lists have been updated, you can change filter settings from 'All' to a more specific selection." + Chr(13) + Chr(10))
-                            sb.AppendLine("Filters behave recursively, meaning an entity filter set to a given customer will return all records related to that customer as well as records from any jobs listed under that customer." + Chr(13) + Chr(10))
+                            sb.AppendLine("Filters can be used to restrict any series in your report to an individual account, class, entity, item or any combination thereof." + vbCrLf)
+                            sb.AppendLine("Filters provide for a useful way to analyze trends occurring within the same transaction type and period, such as 'top three reports' which plot the performance of different customers, products/services, etc." + vbCrLf)
+                            sb.AppendLine("To apply a filter to a given series, first click 'Sync Filters' (not shown).  This will update your filter lists with up-to-date detail from your Company File.  Once your filter lists have been updated, you can change filter settings from 'All' to a more specific selection." + vbCrLf)
+                            sb.AppendLine("Filters behave recursively, meaning an entity filter set to a given customer will return all records related to that customer as well as records from any jobs listed under that customer." + vbCrLf)
                             GroupBox1.Text = "Report Construction - Page 3 of 3"
                             LNK_Next.Enabled = False
                         Case Else
@@ -292,11 +292,11 @@ Public Class UsersGuide
                             PictureBox1.BackgroundImage = My.Resources.HelpImg23
                             PictureBox1.BackgroundImageLayout = ImageLayout.Zoom
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker's secondary reports display additional detail relevant to selections made in the primary report." + Chr(13) + Chr(10))
-                            sb.AppendLine("The 'By Day' report plots daily activity for the selected series and timeframe." + Chr(13) + Chr(10))
-                            sb.AppendLine("The 'By Entity' report uses a pie chart to rank entities active in the selected series and timeframe.  An entity may be a customer, vendor, or employee depending upon transaction type(s) used in your report." + Chr(13) + Chr(10))
-                            sb.AppendLine("The 'By Account' report is identical to the entity report but breaks activities down by QuickBooks account." + Chr(13) + Chr(10))
-                            sb.AppendLine("The 'Data Source' tab allows you to review, search and export the QuickBooks records used to generate your primary report." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker's secondary reports display additional detail relevant to selections made in the primary report." + vbCrLf)
+                            sb.AppendLine("The 'By Day' report plots daily activity for the selected series and timeframe." + vbCrLf)
+                            sb.AppendLine("The 'By Entity' report uses a pie chart to rank entities active in the selected series and timeframe.  An entity may be a customer, vendor, or employee depending upon transaction type(s) used in your report." + vbCrLf)
+                            sb.AppendLine("The 'By Account' report is identical to the entity report but breaks activities down by QuickBooks account." + vbCrLf)
+                            sb.AppendLine("The 'Data Source' tab allows you to review, search and export the QuickBooks records used to generate your primary report." + vbCrLf)
                             sb.AppendLine("The graphs used in the secondary report are interactive; clicking a column or pie segment will display additional detail.")
                             GroupBox1.Text = "Report Surface - Page 2 of 2"
                             LNK_Next.Enabled = False
@@ -348,75 +348,75 @@ Public Class UsersGuide
                         Case "0"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg00
                             sb.AppendLine("")
-                            sb.AppendLine("Welcome to TranxTracker!" + Chr(13) + Chr(10))
-                            sb.AppendLine("In this step-by-step tutorial, we'll walk you through connecting to QuickBooks and building your first custom report." + Chr(13) + Chr(10))
-                            sb.AppendLine("Before we get started, please open a Company File in QuickBooks.  Once your Company File is open, acknowledge any dialog boxes or reminders QuickBooks may have displayed." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Welcome to TranxTracker!" + vbCrLf)
+                            sb.AppendLine("In this step-by-step tutorial, we'll walk you through connecting to QuickBooks and building your first custom report." + vbCrLf)
+                            sb.AppendLine("Before we get started, please open a Company File in QuickBooks.  Once your Company File is open, acknowledge any dialog boxes or reminders QuickBooks may have displayed." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 1 of 10"
                             LNK_Previous.Enabled = False
                         Case "1"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg01
                             sb.AppendLine("")
-                            sb.AppendLine("Each time you run a report, TranxTracker will query QuickBooks for records relevant to the report at hand." + Chr(13) + Chr(10))
-                            sb.AppendLine("In order to communicate with QuickBooks, TranxTracker (like any other integrated application) requires an approved connection with your QuickBooks Company File." + Chr(13) + Chr(10))
-                            sb.AppendLine("To setup a connection, please access Connection Settings from the File menu." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Each time you run a report, TranxTracker will query QuickBooks for records relevant to the report at hand." + vbCrLf)
+                            sb.AppendLine("In order to communicate with QuickBooks, TranxTracker (like any other integrated application) requires an approved connection with your QuickBooks Company File." + vbCrLf)
+                            sb.AppendLine("To setup a connection, please access Connection Settings from the File menu." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 2 of 10"
                         Case "2"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg02
                             sb.AppendLine("")
-                            sb.AppendLine("From the Connection Settings window, please select the QuickBooks version you're using then enter a connection name (any name will do). " + Chr(13) + Chr(10))
-                            sb.AppendLine("Next, click the Test Connection button.  TranxTracker will ping the currently open Company File; in response, QuickBooks will open and display a permissions window. " + Chr(13) + Chr(10))
-                            sb.AppendLine("If clicking Test Connection resulted in an error, please select the 'Connection Troubleshooting' help topic above.  Otherwise, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("From the Connection Settings window, please select the QuickBooks version you're using then enter a connection name (any name will do). " + vbCrLf)
+                            sb.AppendLine("Next, click the Test Connection button.  TranxTracker will ping the currently open Company File; in response, QuickBooks will open and display a permissions window. " + vbCrLf)
+                            sb.AppendLine("If clicking Test Connection resulted in an error, please select the 'Connection Troubleshooting' help topic above.  Otherwise, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 3 of 10"
                         Case "3"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg03
                             PictureBox1.BackgroundImageLayout = ImageLayout.Zoom
                             sb.AppendLine("")
-                            sb.AppendLine("QuickBooks uses a permissions window to ask you whether or not (and to what degree) it is permitted to communicate with a given integrated application." + Chr(13) + Chr(10))
-                            sb.AppendLine("Check the second radio button if you wish to be prompted with this permissions window each time TranxTracker runs a report.  Otherwise, check the third radio button (recommended)." + Chr(13) + Chr(10))
-                            sb.AppendLine("Leave the final checkbox unchecked, click Continue then acknowledge any subsequent messages." + Chr(13) + Chr(10))
-                            sb.AppendLine("When finished, return to TranxTracker and click the Save Settings button." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("QuickBooks uses a permissions window to ask you whether or not (and to what degree) it is permitted to communicate with a given integrated application." + vbCrLf)
+                            sb.AppendLine("Check the second radio button if you wish to be prompted with this permissions window each time TranxTracker runs a report.  Otherwise, check the third radio button (recommended)." + vbCrLf)
+                            sb.AppendLine("Leave the final checkbox unchecked, click Continue then acknowledge any subsequent messages." + vbCrLf)
+                            sb.AppendLine("When finished, return to TranxTracker and click the Save Settings button." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 4 of 10"
                         Case "4"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg04
                             sb.AppendLine("")
-                            sb.AppendLine("Now that we've setup a connection, we're ready to build a new report." + Chr(13) + Chr(10))
-                            sb.AppendLine("Click 'Add New' using the My Reports list located in the upper righthand corner of TranxTracker's main window." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now that we've setup a connection, we're ready to build a new report." + vbCrLf)
+                            sb.AppendLine("Click 'Add New' using the My Reports list located in the upper righthand corner of TranxTracker's main window." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 5 of 10"
                         Case "5"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg05
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker supports thousands of plausible reporting scenarios and automatically stores all assembled reports for your future use." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we'll assemble a simple report comparing estimate and invoice totals for a given year." + Chr(13) + Chr(10))
-                            sb.AppendLine("First, enter a name for your report using the Report Title field located at the top right of the report construction window.  The report name you choose will be listed in your report lineup and will appear at the top of your report once rendered." + Chr(13) + Chr(10))
-                            sb.AppendLine("TranxTracker's filter system enables you to analyze the performance of individual entities, accounts, classes or products/services.  We'll discuss the filter system in detail under the help topic 'Report Construction'." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we won't use filters as we're interested strictly in transaction totals." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker supports thousands of plausible reporting scenarios and automatically stores all assembled reports for your future use." + vbCrLf)
+                            sb.AppendLine("In this example, we'll assemble a simple report comparing estimate and invoice totals for a given year." + vbCrLf)
+                            sb.AppendLine("First, enter a name for your report using the Report Title field located at the top right of the report construction window.  The report name you choose will be listed in your report lineup and will appear at the top of your report once rendered." + vbCrLf)
+                            sb.AppendLine("TranxTracker's filter system enables you to analyze the performance of individual entities, accounts, classes or products/services.  We'll discuss the filter system in detail under the help topic 'Report Construction'." + vbCrLf)
+                            sb.AppendLine("In this example, we won't use filters as we're interested strictly in transaction totals." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 6 of 10"
                         Case "6"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg06
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker groups report results by 'series' for comparative analysis.  For instance, you can compare activities from different customers within a single report by assigning a series to represent each customer." + Chr(13) + Chr(10))
-                            sb.AppendLine("In this example, we'll use one series to represent invoice totals and another to represent estimate totals for the same period." + Chr(13) + Chr(10))
-                            sb.AppendLine("Under the 'Series 1' tab, enter a name for your series then select a tranaction type and year." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker groups report results by 'series' for comparative analysis.  For instance, you can compare activities from different customers within a single report by assigning a series to represent each customer." + vbCrLf)
+                            sb.AppendLine("In this example, we'll use one series to represent invoice totals and another to represent estimate totals for the same period." + vbCrLf)
+                            sb.AppendLine("Under the 'Series 1' tab, enter a name for your series then select a tranaction type and year." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 7 of 10"
                         Case "7"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg07
                             sb.AppendLine("")
-                            sb.AppendLine("Now, tab over to 'Series 2' and enter a name for your second series." + Chr(13) + Chr(10))
-                            sb.AppendLine("Select a transaction type and period, then check the 'Enabled' checkbox." + Chr(13) + Chr(10))
-                            sb.AppendLine("Once satisfied with your selections, click the Save button located at the bottom right of the report construction window (not shown)." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now, tab over to 'Series 2' and enter a name for your second series." + vbCrLf)
+                            sb.AppendLine("Select a transaction type and period, then check the 'Enabled' checkbox." + vbCrLf)
+                            sb.AppendLine("Once satisfied with your selections, click the Save button located at the bottom right of the report construction window (not shown)." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 8 of 10"
                         Case "8"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg08
                             sb.AppendLine("")
-                            sb.AppendLine("Now that you've assembled a new report, you're ready to select and run it using your report lineup." + Chr(13) + Chr(10))
-                            sb.AppendLine("First, confirm that your Company File is still open in QuickBooks then select your report using the My Reports list.  Once selected, click Start to run your report." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("Now that you've assembled a new report, you're ready to select and run it using your report lineup." + vbCrLf)
+                            sb.AppendLine("First, confirm that your Company File is still open in QuickBooks then select your report using the My Reports list.  Once selected, click Start to run your report." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Getting Started - Page 9 of 10"
                         Case Else
                             Exit Sub
@@ -428,21 +428,21 @@ Public Class UsersGuide
                         Case "0"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg10
                             sb.AppendLine("")
-                            sb.AppendLine("There is no limit to the number of reports you can build using TranxTracker, and each report you build is automatically added to your report lineup for future use." + Chr(13) + Chr(10))
-                            sb.AppendLine("New reports can be added at will by clicking Add New in the My Reports list." + Chr(13) + Chr(10))
-                            sb.AppendLine("Click the Start button to run the selected report against the currently open Company File." + Chr(13) + Chr(10))
-                            sb.AppendLine("Click the Edit button to modify or discard the selected report." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("There is no limit to the number of reports you can build using TranxTracker, and each report you build is automatically added to your report lineup for future use." + vbCrLf)
+                            sb.AppendLine("New reports can be added at will by clicking Add New in the My Reports list." + vbCrLf)
+                            sb.AppendLine("Click the Start button to run the selected report against the currently open Company File." + vbCrLf)
+                            sb.AppendLine("Click the Edit button to modify or discard the selected report." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Report Construction - Page 1 of 3"
                             LNK_Previous.Enabled = False
                         Case "1"
                             PictureBox1.BackgroundImage = My.Resources.HelpImg12
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker reports are created, modified or discarded using the report construction window." + Chr(13) + Chr(10))
-                            sb.AppendLine("Reports can be run against any type of QuickBooks transaction and can include multiple series for comparative analysis." + Chr(13) + Chr(10))
-                            sb.AppendLine("To build a single-series report, assign a transaction type and period of interest under the 'Series 1' tab." + Chr(13) + Chr(10))
-                            sb.AppendLine("To build a comparative report, use the additional tabs to analyze up to five different series simultaneously.  Multi-series reports support thousands of possible scenarios and are useful in spotting and analyzing correlative trends." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker reports are created, modified or discarded using the report construction window." + vbCrLf)
+                            sb.AppendLine("Reports can be run against any type of QuickBooks transaction and can include multiple series for comparative analysis." + vbCrLf)
+                            sb.AppendLine("To build a single-series report, assign a transaction type and period of interest under the 'Series 1' tab." + vbCrLf)
+                            sb.AppendLine("To build a comparative report, use the additional tabs to analyze up to five different series simultaneously.  Multi-series reports support thousands of possible scenarios and are useful in spotting and analyzing correlative trends." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Report Construction - Page 2 of 3"
                         Case Else
                             Exit Sub
@@ -455,11 +455,11 @@ Public Class UsersGuide
                             PictureBox1.BackgroundImage = My.Resources.HelpImg20
                             PictureBox1.BackgroundImageLayout = ImageLayout.Zoom
                             sb.AppendLine("")
-                            sb.AppendLine("TranxTracker's interactive report surface is comprised of a primary report and a series of secondary reports." + Chr(13) + Chr(10))
-                            sb.AppendLine("The primary report plots each enabled series as a separate trendline.  Each series is broken down by monthly totals called datapoints." + Chr(13) + Chr(10))
-                            sb.AppendLine("Move your mouse over a datapoint for summary detail or click any datapoint to redraw secondary reports with relevant detail.  Click a series name in the legend to redraw the selected series as a column chart; this will make selection easier when datapoints are grouped close together." + Chr(13) + Chr(10))
-                            sb.AppendLine("The secondary report displays a breakdown by day, entity and account for a selected series and timeframe." + Chr(13) + Chr(10))
-                            sb.AppendLine("When ready, please click Next Page below." + Chr(13) + Chr(10))
+                            sb.AppendLine("TranxTracker's interactive report surface is comprised of a primary report and a series of secondary reports." + vbCrLf)
+                            sb.AppendLine("The primary report plots each enabled series as a separate trendline.  Each series is broken down by monthly totals called datapoints." + vbCrLf)
+                            sb.AppendLine("Move your mouse over a datapoint for summary detail or click any datapoint to redraw secondary reports with relevant detail.  Click a series name in the legend to redraw the selected series as a column chart; this will make selection easier when datapoints are grouped close together." + vbCrLf)
+                            sb.AppendLine("The secondary report displays a breakdown by day, entity and account for a selected series and timeframe." + vbCrLf)
+                            sb.AppendLine("When ready, please click Next Page below." + vbCrLf)
                             GroupBox1.Text = "Report Surface - Page 1 of 2"
                             LNK_Previous.Enabled = False
                         Case Else
