@@ -590,10 +590,7 @@ Module Mod_SeriesBuilder
         Dim oTxnID, oTxnDate, oMonth, oMemo, oEntityRef, oAcctRef, oTxnType As String
         Dim oAmtTemp As Double
         'build the report detail here by running a query thru the Quickbooks SDK
-        Const onErr = 1 'set on error code for when an instance of QB fails
-
-        Sub4_Do_Return_TxnQuery:
-        msgSetRq.Attributes.OnError = onErr
+        msgSetRq.Attributes.OnError = ENRqOnError.roeContinue 'set on error code for when an instance of QB fails
         thisTxnSet = msgSetRq.AppendTransactionQueryRq()
 
         'define query paramaters here
