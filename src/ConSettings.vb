@@ -27,7 +27,7 @@ Public Class ConSettings
 
         'The application name and version info are captured and used to test QuickBooks connectivity. 
 
-        AppName = TB_ConnName.Text.ToString
+        AppName = TB_ConnName.Text
 
         'The corresponding QB release and version are assigned from the user provided QuickBooks version.
 
@@ -79,7 +79,7 @@ Public Class ConSettings
             requestMsgSet = sessionManager.CreateMsgSetRequest(QBRelease, QBMajorVersion, 0)
             ' The AppName passed here is the name QuickBooks lists under Integrated Applications.
             ' The empty first argument leaves the application ID blank.
-            sessionManager.OpenConnection("", AppName.ToString)
+            sessionManager.OpenConnection("", AppName)
             ' An empty file path makes the session use the company file that is currently open in
             ' QuickBooks. The connection is closed even when the session fails to begin.
             Try
@@ -99,7 +99,7 @@ Public Class ConSettings
                 BTN_TestConn.Enabled = True
 
             ElseIf Not QBConOK Then
-                MessageBox.Show("The following error prevented TranxTracker from connecting to QuickBooks:" + vbCrLf + vbCrLf + ex.Message.ToString + vbCrLf + vbCrLf + "Please confirm that your Company File is open and that all dialog boxes and reminders have been acknowledged.  Should this problem persist, please see the Connection Troubleshooting section of the User's Guide (under the Help menu) or contact us at support@vendor.example.", "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show("The following error prevented TranxTracker from connecting to QuickBooks:" + vbCrLf + vbCrLf + ex.Message + vbCrLf + vbCrLf + "Please confirm that your Company File is open and that all dialog boxes and reminders have been acknowledged.  Should this problem persist, please see the Connection Troubleshooting section of the User's Guide (under the Help menu) or contact us at support@vendor.example.", "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 BTN_Save.Enabled = False
                 BTN_TestConn.Enabled = True
             End If
@@ -112,8 +112,8 @@ Public Class ConSettings
             'Update the Connection Settings form and enable the SAVE button allowing the user to save and close the form. 
             Me.Refresh()
             My.Settings.QBConOK = True
-            My.Settings.QBAppName = AppName.ToString
-            My.Settings.QBRelease = QBRelease.ToString
+            My.Settings.QBAppName = AppName
+            My.Settings.QBRelease = QBRelease
             My.Settings.QBImplementation = QBMajorVersion
             My.Settings.QBVersionIndex = DDL_Implementation.SelectedIndex
             My.Settings.Save()
@@ -154,7 +154,7 @@ Public Class ConSettings
 
             'Update the app settings with the values currently within the message boxes. Note that that the DDL index is used to populate the ProductRelease and Implementation variables for reference by the QuickBooks messaging system.
 
-            AppName = TB_ConnName.Text.ToString
+            AppName = TB_ConnName.Text
 
             Select Case DDL_Implementation.SelectedIndex
                 Case 0
@@ -186,8 +186,8 @@ Public Class ConSettings
             ' QBConOK is written as True without a new test. Save is enabled only after a good
             ' test in this session or a stored QBConOK of True.
             My.Settings.QBConOK = True
-            My.Settings.QBAppName = AppName.ToString
-            My.Settings.QBRelease = QBRelease.ToString
+            My.Settings.QBAppName = AppName
+            My.Settings.QBRelease = QBRelease
             My.Settings.QBImplementation = QBImplementation
             My.Settings.QBVersionIndex = DDL_Implementation.SelectedIndex
             My.Settings.Save()

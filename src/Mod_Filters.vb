@@ -62,18 +62,18 @@ Module Mod_Filters
         Dim qbi As String = ""
         Dim qba As String = My.Settings.QBAppName
         Dim qbr As String = My.Settings.QBRelease
-        Dim qbimp As Short = CShort(My.Settings.QBImplementation)
+        Dim qbimp As Short = My.Settings.QBImplementation
 
         Try
             ' Per the QBFC signature, the arguments are the country, the qbXML major version, and
             ' minor version 0.
             msgSetRq = SessMgr.CreateMsgSetRequest(qbr, qbimp, 0)
-            SessMgr.OpenConnection("", qba.ToString)
+            SessMgr.OpenConnection("", qba)
             ' An empty file path opens the company file that is currently open in QuickBooks.
             ' omDontCare accepts either single-user or multi-user mode.
             SessMgr.BeginSession("", QBFC10.ENOpenMode.omDontCare)
         Catch ex As Exception
-            conFailMsg = ex.Message.ToString
+            conFailMsg = ex.Message
             isQBConFailure = True
 
             ' The failure may have come before a connection or session existed, so errors from
@@ -94,7 +94,7 @@ Module Mod_Filters
             Try
                 thread_conn.Open()
             Catch ex As Exception
-                conFailMsg = ex.Message.ToString
+                conFailMsg = ex.Message
                 isSQLConFailure = True
                 SessMgr.EndSession()
                 SessMgr.CloseConnection()
@@ -168,7 +168,7 @@ Module Mod_Filters
     Private Sub OnWorkComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         If e.Error IsNot Nothing Then
             DisposeBW()
-            System.Windows.Forms.MessageBox.Show("TranxTracker encountered the following error while building your report: " & vbCrLf & vbCrLf & e.Error.Message.ToString & vbCrLf & vbCrLf & "Please retry running the selected report; should this problem persist, please send the above error details to support@vendor.example and we'll be glad to assist you.", "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            System.Windows.Forms.MessageBox.Show("TranxTracker encountered the following error while building your report: " & vbCrLf & vbCrLf & e.Error.Message & vbCrLf & vbCrLf & "Please retry running the selected report; should this problem persist, please send the above error details to support@vendor.example and we'll be glad to assist you.", "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         Else
             DisposeBW()
 

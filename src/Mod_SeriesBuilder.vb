@@ -211,11 +211,11 @@ Module Mod_SeriesBuilder
         'Create Quickbooks Request
         Try
         msgSetRq = SessMgr.CreateMsgSetRequest(rel, MajVer, 0)
-        SessMgr.OpenConnection("", AppName.ToString)
+        SessMgr.OpenConnection("", AppName)
         ' The empty file path opens the company file currently open in QuickBooks.
         SessMgr.BeginSession("", ENOpenMode.omDontCare)
         Catch ex As Exception
-            conFailMsg = ex.Message.ToString
+            conFailMsg = ex.Message
             isQBConFailure = True
             ' Saved to settings, so the failed state persists beyond this run.
             My.Settings.QBConOK = False
@@ -247,7 +247,7 @@ Module Mod_SeriesBuilder
                 ' thread_conn after the previous run.
                 thread_conn.Open()
             Catch ex As Exception
-                conFailMsg = ex.Message.ToString
+                conFailMsg = ex.Message
                 isSQLConFailure = True
                 SessMgr.EndSession()
                 SessMgr.CloseConnection()
@@ -346,7 +346,7 @@ Module Mod_SeriesBuilder
         If e.Error IsNot Nothing Then
             DisposeBW()
             MessageBox.Show("TranxTracker encountered the following error while building your report: " & vbCrLf & vbCrLf & _
-                             e.Error.Message.ToString & _
+                             e.Error.Message & _
                              vbCrLf & vbCrLf & "Please retry running the selected report; should this problem persist, " & _
                              "please email the above error details to support@vendor.example and we'll be glad to assist you.", _
                              "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -485,7 +485,7 @@ Module Mod_SeriesBuilder
                 End If
             Catch ex As Exception
                 MessageBox.Show("TranxTracker encountered the following error while building your report:" & vbCrLf & vbCrLf & _
-                            ex.Message.ToString & vbCrLf & vbCrLf & _
+                            ex.Message & vbCrLf & vbCrLf & _
                             "Should this problem persist, please send the above error message to support@vendor.example; we'll be glad to assist you.", _
                             "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Finally
@@ -549,7 +549,7 @@ Module Mod_SeriesBuilder
                 End If
             Catch ex As Exception
                 MessageBox.Show("TranxTracker encountered the following error while building your report:" & vbCrLf & vbCrLf & _
-                        ex.Message.ToString & vbCrLf & vbCrLf & _
+                        ex.Message & vbCrLf & vbCrLf & _
                         "Should this problem persist, please send the above error message to support@vendor.example; we'll be glad to assist you.", _
                         "TranxTracker Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Finally
@@ -605,81 +605,81 @@ Module Mod_SeriesBuilder
         Dim rItem As String = Nothing 'item filter for the report
 
         'select the proper series that corresponds with the calling subs series number, declare params for that report and associate variables both globally and locally
-        If sNum.ToString = "s1" Then
+        If sNum = "s1" Then
 
             rName = s1name
             rType = s1type
             ' The year becomes a full calendar range: "2015" gives 01/01/2015 to 12/31/2015.
             ' DateTime.Parse reads these strings with the current culture, which must accept
             ' month/day/year order.
-            rStartDt = "01/01/" & s1year.ToString
-            rEndDt = "12/31/" & s1year.ToString
+            rStartDt = "01/01/" & s1year
+            rEndDt = "12/31/" & s1year
             rAcct = s1account
             rClass = s1class
             rEntity = s1entity
             rItem = s1item
 
             'define message variable per item here
-            statMsg = "Status: Building " & s1name.ToString
-        ElseIf sNum.ToString = "s2" Then
+            statMsg = "Status: Building " & s1name
+        ElseIf sNum = "s2" Then
 
             rName = s2name
             rType = s2type
-            rStartDt = "01/01/" & s2year.ToString
-            rEndDt = "12/31/" & s2year.ToString
+            rStartDt = "01/01/" & s2year
+            rEndDt = "12/31/" & s2year
             rAcct = s2account
             rClass = s2class
             rEntity = s2entity
             rItem = s2item
 
             'define message variable per item here
-            statMsg = "Status: Building " & s2name.ToString
-        ElseIf sNum.ToString = "s3" Then
+            statMsg = "Status: Building " & s2name
+        ElseIf sNum = "s3" Then
 
             rName = s3name
             rType = s3type
-            rStartDt = "01/01/" & s3year.ToString
-            rEndDt = "12/31/" & s3year.ToString
+            rStartDt = "01/01/" & s3year
+            rEndDt = "12/31/" & s3year
             rAcct = s3account
             rClass = s3class
             rEntity = s3entity
             rItem = s3item
 
             'define message variable per item here
-            statMsg = "Status: Building " & s3name.ToString
-        ElseIf sNum.ToString = "s4" Then
+            statMsg = "Status: Building " & s3name
+        ElseIf sNum = "s4" Then
 
             rName = s4name
             rType = s4type
-            rStartDt = "01/01/" & s4year.ToString
-            rEndDt = "12/31/" & s4year.ToString
+            rStartDt = "01/01/" & s4year
+            rEndDt = "12/31/" & s4year
             rAcct = s4account
             rClass = s4class
             rEntity = s4entity
             rItem = s4item
 
             'define message variable per item here
-            statMsg = "Status: Building " & s4name.ToString
-        ElseIf sNum.ToString = "s5" Then
+            statMsg = "Status: Building " & s4name
+        ElseIf sNum = "s5" Then
 
             rName = s5name
             rType = s5type
-            rStartDt = "01/01/" & s5year.ToString
-            rEndDt = "12/31/" & s5year.ToString
+            rStartDt = "01/01/" & s5year
+            rEndDt = "12/31/" & s5year
             rAcct = s5account
             rClass = s5class
             rEntity = s5entity
             rItem = s5item
 
             'define message variable here
-            statMsg = "Status: Building " & s5name.ToString
+            statMsg = "Status: Building " & s5name
         End If
 
         'set filter variables
         Dim filterTxnType As ENTxnTypeFilter
         filterTxnType = ENTxnTypeFilter.ttfAll
         ' Text that matches none of these cases, such as "All Transactions", keeps ttfAll.
-        Select Case rType.ToString
+        Select Case rType
             Case "Accounts Receivable Refund" : filterTxnType = ENTxnTypeFilter.ttfARRefundCreditCard
             Case "Bill" : filterTxnType = ENTxnTypeFilter.ttfBill
             Case "Bill Payment by Check" : filterTxnType = ENTxnTypeFilter.ttfBillPaymentCheck
@@ -810,7 +810,7 @@ Module Mod_SeriesBuilder
                             If Not TxnRet.Amount Is Nothing Then oAmtTemp = CDbl(TxnRet.Amount.GetAsString())
                             If Not TxnRet.Memo Is Nothing Then oMemo = TxnRet.Memo.GetValue()
                             ' Memos longer than 250 characters are cut to their first 250.
-                            If oMemo.Count > 250 Then oMemo = oMemo.Remove(250).ToString
+                            If oMemo.Count > 250 Then oMemo = oMemo.Remove(250)
                             'write the item to the temporary table
                             If oTxnDate <> "[Unspecified]" Then
                                 ' Uses the module-level dr field.
