@@ -59,7 +59,6 @@ Module Mod_Filters
         IncludeCustomItems = False
 
         ' Init and Start Quickbooks Connection
-        Dim qbi As String = ""
         Dim qba As String = My.Settings.QBAppName
         Dim qbr As String = My.Settings.QBRelease
         Dim qbimp As Short = My.Settings.QBImplementation
@@ -270,7 +269,6 @@ Module Mod_Filters
                 ' runs zero times and only the DELETE below takes effect.
                 MaxRecords = QBRRetList.Count - 1
                 Dim curOper As Double = 0.0
-                Dim curStat As String = ""
 
                 For RCount = 0 To MaxRecords
                     If Not worker.CancellationPending Then
@@ -330,7 +328,6 @@ Module Mod_Filters
 
             ' Cache dataset parameters
             Dim CellMaxCols As Integer = ds.Tables("temp").Columns.Count - 1
-            Dim CellMaxRows As Integer = ds.Tables("temp").Rows.Count
 
             ' Trim away white space pattern from results
             Dim objRegExp As New System.Text.RegularExpressions.Regex(rgxPattern, RegexOptions.IgnoreCase)
@@ -432,7 +429,6 @@ Module Mod_Filters
                 QBRRetList = QBResponse.Detail
                 MaxRecords = QBRRetList.Count - 1
                 Dim curOper As Double = 0.0
-                Dim curStat As String = ""
 
                 For RCount = 0 To MaxRecords
                     If Not worker.CancellationPending Then
@@ -480,7 +476,6 @@ Module Mod_Filters
 
             ' Cache dataset parameters
             Dim CellMaxCols As Integer = ds.Tables("temp").Columns.Count - 1
-            Dim CellMaxRows As Integer = ds.Tables("temp").Rows.Count
 
             ' Trim away white space pattern from results
             Dim objRegExp As New System.Text.RegularExpressions.Regex(rgxPattern, RegexOptions.IgnoreCase)
@@ -575,7 +570,6 @@ Module Mod_Filters
                 QBRRetList = QBResponse.Detail
                 MaxRecords = QBRRetList.Count - 1
                 Dim curOper As Double = 0.0
-                Dim curStat As String = ""
 
                 For RCount = 0 To MaxRecords
                     If Not worker.CancellationPending Then
@@ -652,7 +646,6 @@ Module Mod_Filters
 
             ' Cache dataset parameters
             Dim CellMaxCols As Integer = ds.Tables("temp").Columns.Count - 1
-            Dim CellMaxRows As Integer = ds.Tables("temp").Rows.Count
 
             ' Trim away white space pattern from results
             Dim objRegExp As New System.Text.RegularExpressions.Regex(rgxPattern, RegexOptions.IgnoreCase)
@@ -746,7 +739,6 @@ Module Mod_Filters
                 QBRRetList = QBResponse.Detail
                 MaxRecords = QBRRetList.Count - 1
                 Dim curOper As Double = 0.0
-                Dim curStat As String = ""
 
                 For RCount = 0 To MaxRecords
                     If Not worker.CancellationPending Then
@@ -889,7 +881,6 @@ Module Mod_Filters
 
             ' Cache dataset parameters
             Dim CellMaxCols As Integer = ds.Tables("temp").Columns.Count - 1
-            Dim CellMaxRows As Integer = ds.Tables("temp").Rows.Count
 
             ' Trim away white space pattern from results
             Dim objRegExp As New System.Text.RegularExpressions.Regex(rgxPattern, RegexOptions.IgnoreCase)

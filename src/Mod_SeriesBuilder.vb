@@ -198,7 +198,6 @@ Module Mod_SeriesBuilder
         IncludeCustomItems = False
 
         'initialize worker process
-        Dim conVar_a As String = "" 'temp inbound connection variable
         Dim AppName As String 'app name key 
         Dim rel As String 'release version key 
         Dim MajVer As Short 'major version key (SDK Version)
